@@ -151,6 +151,7 @@ Public Class ShopScanner
             req.Timeout = 30000
             resp = DirectCast(req.GetResponse(), HttpWebResponse)
             mStatuscode = resp.StatusCode
+            resp.Close()
         Catch ex As Exception
             ' Any failure to reach the WSDL throws instead of returning False. False is only
             ' returned for a non-OK HTTP status.
