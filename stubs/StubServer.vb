@@ -20,7 +20,7 @@ Public Class StubServer
     Private ReadOnly mListener As New HttpListener()
     Private ReadOnly mstrScannerTable As String
     Private ReadOnly mstrUpdateFolder As String
-    Private ReadOnly mOrders As New Dictionary(Of String, String) 'order ID -> page of the order
+    Private ReadOnly mOrders As New Dictionary(Of String, String) 'order ID -> page of the order, served by one thread
     Private mintLastOrderID As Integer = 1000
 
     Public Shared Sub Main(ByVal args() As String)
@@ -132,13 +132,11 @@ Public Class StubServer
             intProducts = 0
         End Try
         If intProducts > 0 Then
-            SyncLock mOrders
-                mintLastOrderID += 1
-                mOrders(mintLastOrderID.ToString()) = "<html><body><h1>Quick order " & mintLastOrderID & "</h1><p>Scanner: " & _
-                    SecurityElement.Escape(order.DocumentElement.GetAttribute("ForeignID")) & "</p><table border=""1""><tr><th>Product</th><th>Quantity</th></tr>" & _
-                    strRows & "</table></body></html>"
-                strAnswer = "SUCCESS;" & mintLastOrderID & ";" & baseURL & "/orders/" & mintLastOrderID
-            End SyncLock
+            mintLastOrderID += 1
+            mOrders(mintLastOrderID.ToString()) = "<html><body><h1>Quick order " & mintLastOrderID & "</h1><p>Scanner: " & _
+                SecurityElement.Escape(order.DocumentElement.GetAttribute("ForeignID")) & "</p><table border=""1""><tr><th>Product</th><th>Quantity</th></tr>" & _
+                strRows & "</table></body></html>"
+            strAnswer = "SUCCESS;" & mintLastOrderID & ";" & baseURL & "/orders/" & mintLastOrderID
         End If
         Return "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body>" & _
             "<" & request.LocalName & "Response xmlns=""" & request.NamespaceURI & """><return>" & SecurityElement.Escape(strAnswer) & "</return>" & _

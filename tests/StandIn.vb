@@ -11,7 +11,8 @@ Imports Xunit
 Public Module StandIn
 
     Public Const BASE_URL As String = "http://localhost:8766"
-    Public ReadOnly UpdateFolder As String = Path.Combine(Path.GetTempPath(), "AlroRioTests", "update")
+    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "AlroRioTests")
+    Public ReadOnly UpdateFolder As String = Path.Combine(Folder, "update")
     Private mServer As StubServer
 
     ''' <summary>
@@ -19,13 +20,14 @@ Public Module StandIn
     ''' </summary>
     Public Function NewProvider() As QuickOrderServiceURLProvider
         If mServer Is Nothing Then
-            Directory.CreateDirectory(UpdateFolder)
-            File.WriteAllLines(Path.Combine(UpdateFolder, "..", "scanners.txt"), New String() {"0807179;massiveart;D", "0912001;hybris;Q"})
+            If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
             If Directory.Exists(Path.Combine(Application.StartupPath, "archive")) Then Directory.Delete(Path.Combine(Application.StartupPath, "archive"), True)
-            mServer = New StubServer(8766, Path.Combine(UpdateFolder, "..", "scanners.txt"), UpdateFolder)
+            Directory.CreateDirectory(UpdateFolder)
+            File.WriteAllLines(Path.Combine(Folder, "scanners.txt"), New String() {"0807179;massiveart;D", "0912001;hybris;Q"})
+            mServer = New StubServer(8766, Path.Combine(Folder, "scanners.txt"), UpdateFolder)
             mServer.Start()
         End If
-        Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "AlroRioTests", Guid.NewGuid().ToString())).FullName
+        Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Folder, Guid.NewGuid().ToString())).FullName
         Dim provider As New QuickOrderServiceURLProvider()
         provider.URL = BASE_URL & "/massiveart"
         provider.ScannerLookupURL = BASE_URL & "/scanners"
