@@ -77,7 +77,8 @@ Public Class ShopScanner
                 strAusgabe = sr.ReadLine
                 ' Each line is split on ';' as scan date, barcode and an optional serial
                 ' number. The first line with fewer than two fields ends the read, because the
-                ' exception is swallowed, and the rows read before it are kept.
+                ' exception is swallowed, and the rows read before it are kept. The reader is
+                ' closed either way.
                 mdtRawData.Rows.Add(New Object() {strAusgabe.Split(New Char() {";"c})(0), strAusgabe.Split(New Char() {";"c})(1)})
                 ' The serial number is taken only while it is still empty, so a value already
                 ' set by an earlier read or by an archive load is kept.
@@ -89,9 +90,10 @@ Public Class ShopScanner
                     End Try
                 End If
             End While
-            sr.Close()
         Catch ex As Exception
             'ignore
+        Finally
+            sr.Close()
         End Try
         mdtRawData.AcceptChanges()
         Return mdtRawData

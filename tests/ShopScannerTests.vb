@@ -43,6 +43,7 @@ Public Class ShopScannerTests
         Dim scanner As New ShopScanner()
 
         Assert.Equal(4, scanner.ReadScannedData().Rows.Count)
+        File.Open(SCANNER_FILE, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
         Assert.Equal("0807179", scanner.SerialNumber)
         Dim totals As DataTable = scanner.ConsolidateScanData(scanner.ReadScannedData())
         Assert.Equal(2, totals.Rows.Count)
