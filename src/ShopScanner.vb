@@ -198,11 +198,14 @@ Public Class ShopScanner
         mstrQuickOrderURL = ""
 
         ' Raw and consolidated tables are cached in member variables and rebuilt only when
-        ' empty. Archive orders must never fall back to the scanner file.
+        ' empty. Archive orders must never fall back to the scanner file. Once the order XML is
+        ' built they are emptied, so the next order reads the scanner file again.
         If mdtRawData Is Nothing And Not fromArchive Then ReadScannedData()
         If mdtConsolidated Is Nothing Then ConsolidateScanData(mdtRawData)
 
         xmlStream = createXMLStream(mdtConsolidated)
+        mdtRawData = Nothing
+        mdtConsolidated = Nothing
 
         Try
             If mQuickOrderServiceURLProvider.ShopType = QuickOrderServiceURLProvider.stShopType.massiveart Then
@@ -229,7 +232,11 @@ Public Class ShopScanner
             ' Archiving, cleanup and deleting the scanner file happen only after success. The
             ' raw file is deleted last, so a failed send keeps the scans for a retry.
             writeArchiveFile(strOrderID, xmlStream)
-            cleanUpArchive()
+            Try
+                cleanUpArchive()
+            Catch ex As Exception
+                'just ignore errors while cleaning up the archive, the order is sent
+            End Try
             If clearScannerRawData Then Me.clearScannerRawData()
         Else
             Throw New CreateOrderException("QuickOrder Status: " & strStatus & ", OrderID: " & strOrderID)

@@ -70,6 +70,28 @@ Public Class ShopScannerTests
         Dim page As String = New WebClient().DownloadString(resend.QuickOrderURL)
         Assert.Contains("Scanner: 0807179", page)
         Assert.Contains("<td>4006381333931</td><td>2</td>", page)
+
+        resend.CreateQuickOrder(False)
+        page = New WebClient().DownloadString(resend.QuickOrderURL)
+        Assert.Contains("<td>5000112637922</td><td>1</td>", page)
+        Assert.DoesNotContain("4006381333931", page)
+    End Sub
+
+    <Fact>
+    Public Sub SentOrderDeletesTheScansEvenWhenTheArchiveCannotBeKept()
+        Dim provider As QuickOrderServiceURLProvider = StandIn.NewProvider()
+        Dim archive As String = Path.Combine(Windows.Forms.Application.StartupPath, "archive")
+        If Directory.Exists(archive) Then Directory.Delete(archive, True)
+        File.WriteAllText(archive, "")
+        File.WriteAllLines(SCANNER_FILE, New String() {"2026-12-15 10:00:01;4006381333931;0807179"})
+        Dim scanner As New ShopScanner()
+        scanner.URLProvider = provider
+        Try
+            Assert.NotEmpty(scanner.CreateQuickOrder(True))
+            Assert.False(File.Exists(SCANNER_FILE))
+        Finally
+            File.Delete(archive)
+        End Try
     End Sub
 
     <Fact>
