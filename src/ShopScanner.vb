@@ -442,7 +442,7 @@ Public Class ShopScanner
             Next
             dtResult.AcceptChanges()
         Catch ex As Exception
-
+            Throw New ArchiveException(ex.Message)
         End Try
 
         Return dtResult

@@ -284,11 +284,12 @@ Public Class frmMain
 
     Private Sub ShowQuickOrder(ByVal filename As String)
         Try
-            ' On failure the right grid and the serial keep their old values.
+            ' On failure the right grid is emptied, so no order can be sent from it.
             dgvConsolidated.DataSource = mssc.readArchiveFile(filename)
             txtSerial.Text = mssc.SerialNumber
         Catch ex As Exception
-
+            dgvConsolidated.DataSource = Nothing
+            MsgBox("Cannot read Archive. Detailed message: " & ex.Message, MsgBoxStyle.OkOnly, Me.ProductName)
         End Try
     End Sub
     Private Sub processShopRedirection()
@@ -312,9 +313,9 @@ Public Class frmMain
     Private Sub leftGridViewSelectionChange(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvRawData.RowEnter
         If rbArchive.Checked Then
             ' Only archive mode loads a file per row. It uses the hidden FullFilename column of
-            ' the row just entered.
-            ShowQuickOrder(CType(dgvRawData.DataSource, DataTable).Rows(e.RowIndex).Item("FullFilename").ToString)
-            lblTarget.Text = "Selected QuickOrder: " & CType(dgvRawData.DataSource, DataTable).Rows(e.RowIndex).Item("QuickOrderID").ToString
+            ' the row just entered, as bound to the grid row, so a sorted grid loads the right file.
+            ShowQuickOrder(CType(dgvRawData.Rows(e.RowIndex).DataBoundItem, DataRowView).Item("FullFilename").ToString)
+            lblTarget.Text = "Selected QuickOrder: " & CType(dgvRawData.Rows(e.RowIndex).DataBoundItem, DataRowView).Item("QuickOrderID").ToString
         End If
 
     End Sub
