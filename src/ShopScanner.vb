@@ -68,6 +68,7 @@ Public Class ShopScanner
         End Try
 
         mdtRawData = New DataTable("Barcodes")
+        mstrSerialNumber = ""
         With mdtRawData.Columns
             .Add("ScanDate", GetType(DateTime))
             .Add("Barcode", GetType(String))
@@ -80,8 +81,8 @@ Public Class ShopScanner
                 ' exception is swallowed, and the rows read before it are kept. The reader is
                 ' closed either way.
                 mdtRawData.Rows.Add(New Object() {strAusgabe.Split(New Char() {";"c})(0), strAusgabe.Split(New Char() {";"c})(1)})
-                ' The serial number is taken only while it is still empty, so a value already
-                ' set by an earlier read or by an archive load is kept.
+                ' The serial number is taken from the first line that has one; each read starts
+                ' with an empty serial, so one from an earlier read or an archive load is dropped.
                 If mstrSerialNumber.Length = 0 Then
                     Try
                         mstrSerialNumber = strAusgabe.Split(New Char() {";"c})(2)
@@ -227,7 +228,7 @@ Public Class ShopScanner
 
 
         ' Only a SUCCESS status with a non-empty order ID counts as sent. An unknown shop type
-        ' or a swallowed Hybris error leaves the response empty, so it fails here.
+        ' leaves the response empty, so it fails here.
         If strOrderID.Length > 0 And strStatus = "SUCCESS" Then
             ' Archiving, cleanup and deleting the scanner file happen only after success. The
             ' raw file is deleted last, so a failed send keeps the scans for a retry.
@@ -267,12 +268,12 @@ Public Class ShopScanner
 
         req.strXml = requestXML
 
-        ' Errors from the Hybris call are swallowed. The caller then sees an empty response
-        ' and raises CreateOrderException with an empty status.
+        ' Errors from the Hybris call are passed on. The caller raises CreateOrderException
+        ' with their message.
         Try
             resp = ws.create(req)
         Catch ex As Exception
-            ' do nothing
+            Throw
         End Try
 
         If Not resp Is Nothing Then
@@ -498,9 +499,9 @@ Public Class ShopScanner
                 End If
             Next
             ' The last run is never flushed inside the loop, so it is written here. With no
-            ' raw rows the table stays empty.
+            ' raw rows, or only empty products, the table stays empty.
             With mdtConsolidated
-                .Rows.Add(New Object() {strOldProduct, intCount})
+                If Not strOldProduct = "" Then .Rows.Add(New Object() {strOldProduct, intCount})
                 .AcceptChanges()
             End With
         End If
