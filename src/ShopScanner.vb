@@ -319,7 +319,7 @@ Public Class ShopScanner
     Private Sub writeArchiveFile(ByVal orderID As String, ByVal xmlStream As String)
         ' The file name is ivQuickOrder_<orderID>_<timestamp>.xml. getArchiveFilelist splits
         ' it on '_', so the order ID must not contain '_'.
-        Dim strArchiveFile As String = ARCHIVE_FILE_PREFIX & "_" & orderID & "_" & Now.ToString(ARCHIVE_FILENAME_DATEPATTERN) & ".xml"
+        Dim strArchiveFile As String = ARCHIVE_FILE_PREFIX & "_" & orderID & "_" & Now.ToString(ARCHIVE_FILENAME_DATEPATTERN) & "." & ARCHIVE_FILE_EXTENSION
         Dim writer As StreamWriter
 
         Try
@@ -353,7 +353,7 @@ Public Class ShopScanner
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub cleanUpArchive()
-        Dim dirArchive As New DirectoryInfo(Application.StartupPath & "\" & "archive")
+        Dim dirArchive As New DirectoryInfo(Application.StartupPath & "\" & ARCHIVE_DIRECTORY)
         Dim arrFiles() As FileInfo
         Dim i As Integer
 
@@ -375,7 +375,7 @@ Public Class ShopScanner
     End Sub
 
     Public Function getArchiveFilelist() As DataTable
-        Dim dirArchive As New DirectoryInfo(Application.StartupPath & "\" & "archive")
+        Dim dirArchive As New DirectoryInfo(Application.StartupPath & "\" & ARCHIVE_DIRECTORY)
         Dim arrFiles() As FileInfo
         Dim dtResult As New DataTable
         Dim dtCreated As DateTime
