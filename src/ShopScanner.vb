@@ -146,23 +146,23 @@ Public Class ShopScanner
     Public Function ConnectionIsOK(Optional ByRef strStatuscode As String = "") As Boolean
         Dim req As HttpWebRequest
         Dim resp As HttpWebResponse
-        Dim mStatuscode As HttpStatusCode = HttpStatusCode.NotFound
+        Dim statusCode As HttpStatusCode = HttpStatusCode.NotFound
 
         Try
             req = DirectCast(WebRequest.Create(mQuickOrderServiceURLProvider.WsdlURL), HttpWebRequest)
             ' Timeout is in milliseconds: 30 seconds.
             req.Timeout = 30000
             resp = DirectCast(req.GetResponse(), HttpWebResponse)
-            mStatuscode = resp.StatusCode
+            statusCode = resp.StatusCode
             resp.Close()
         Catch ex As Exception
             ' Any failure to reach the WSDL throws instead of returning False. False is only
             ' returned for a non-OK HTTP status.
             Throw New UploadConnectionException("WebService connection check failed. Detailed message: " & ex.Message)
         End Try
-        strStatuscode = mStatuscode.ToString()
+        strStatuscode = statusCode.ToString()
         ' strStatuscode receives the enum name, e.g. "OK" or "NotFound".
-        Return (mStatuscode = HttpStatusCode.OK)
+        Return (statusCode = HttpStatusCode.OK)
     End Function
 
     ''' <summary>
