@@ -247,12 +247,10 @@ Public Class ShopScanner
 
     Private Function processMassiveArtQuickOrderService(ByVal requestXML As String) As String
         Dim ws As Service_QuickorderServiceService
-        Dim strResponse As String
 
         ws = New Service_QuickorderServiceService()
         ws.Url = mQuickOrderServiceURLProvider.URL
-        strResponse = ws.create(requestXML)
-        Return strResponse
+        Return ws.create(requestXML)
     End Function
 
     Private Function processHybrisOrderService(ByVal requestXML As String) As String
@@ -270,11 +268,7 @@ Public Class ShopScanner
 
         ' Errors from the Hybris call are passed on. The caller raises CreateOrderException
         ' with their message.
-        Try
-            resp = ws.create(req)
-        Catch ex As Exception
-            Throw
-        End Try
+        resp = ws.create(req)
 
         If Not resp Is Nothing Then
             strResponse = resp.[return]
@@ -435,10 +429,10 @@ Public Class ShopScanner
             xmlDoc.Load(filename)
             ' The serial number comes from the ForeignID attribute of the root element and
             ' replaces the current one.
-            mstrSerialNumber = xmlDoc.SelectNodes("/Products").Item(0).Attributes.GetNamedItem("ForeignID").Value.ToString
+            mstrSerialNumber = xmlDoc.SelectNodes("/Products").Item(0).Attributes.GetNamedItem("ForeignID").Value
             xmlContent = xmlDoc.SelectNodes("/Products/Product")
             For Each Node In xmlContent
-                dtResult.Rows.Add(Node.Attributes.GetNamedItem("ID").Value.ToString, _
+                dtResult.Rows.Add(Node.Attributes.GetNamedItem("ID").Value, _
                                   CInt(Node.Attributes.GetNamedItem("Quantity").Value))
             Next
             dtResult.AcceptChanges()
