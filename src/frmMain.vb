@@ -248,9 +248,9 @@ Public Class frmMain
         ' A new instance every time drops the serial, data and URLProvider of the last read.
         mssc = New ShopScanner()
         Try
-            Dim myDataTable As DataTable = mssc.ReadScannedData()
-            dgvRawData.DataSource = myDataTable
-            dgvConsolidated.DataSource = mssc.ConsolidateScanData(myDataTable)
+            Dim dtRawData As DataTable = mssc.ReadScannedData()
+            dgvRawData.DataSource = dtRawData
+            dgvConsolidated.DataSource = mssc.ConsolidateScanData(dtRawData)
             txtSerial.Text = mssc.SerialNumber
         Catch ex As ShopScannerException
             MsgBox("Cannot read Scannerdata. Detailed message: " & ex.Message, MsgBoxStyle.OkOnly, Me.ProductName)
