@@ -24,7 +24,6 @@ Public Class frmMain
         parseCommandLine()
         mqosup = New QuickOrderServiceURLProvider()
         initShopScanner()
-        Dim orderId As String
         Try
             ' Reading the scanner here fills mssc.SerialNumber for the shop lookup below. Errors
             ' other than an empty scanner are ignored, so the lookup then runs with whatever
@@ -78,7 +77,7 @@ Public Class frmMain
                 With mssc
                     ' With no connection the user is told and the process ends at once.
                     If .ConnectionIsOK("") Then
-                        orderId = mssc.CreateQuickOrder(True)
+                        mssc.CreateQuickOrder(True)
                         Process.Start(mssc.QuickOrderURL)
                         Me.Cursor = Cursors.Default
                     Else
@@ -150,7 +149,6 @@ Public Class frmMain
     End Sub
     Private Sub btnGenerateQuickOrder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGenerateQuickOrder.Click
         Dim orderId As String = ""
-        Dim orderUrl As String = ""
         initShopScanner()
         ' readScannerData always replaces mssc with a new ShopScanner, which leaves URLProvider
         ' unset, so it is set again here.
@@ -166,8 +164,7 @@ Public Class frmMain
                     ' In archive mode the order comes from the archive entry shown in the right
                     ' grid. Until a row is picked, initGridViews leaves this DataSource as
                     ' Nothing.
-                    Dim filter As DataTable = CType(dgvConsolidated.DataSource, DataTable)
-                    orderId = mssc.CreateQuickOrderFromArchive(filter, txtSerial.Text)
+                    orderId = mssc.CreateQuickOrderFromArchive(CType(dgvConsolidated.DataSource, DataTable), txtSerial.Text)
             End Select
 
             txtQuickOrderID.Text = orderId
@@ -300,7 +297,6 @@ Public Class frmMain
             .ScannerSerial = mssc.SerialNumber
             .determineShopType(mqosup)
         End With
-        ssr = Nothing
         lblScannerStatus.Text = mqosup.ScannerStatusText & " (" & mqosup.ShopType.ToString & ")"
         txtWebServiceURL.Text = mqosup.URL
     End Sub
